@@ -62,10 +62,10 @@ Public Class Form2
     Private Sub Form2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         Try
-            worker1.CancelAsync()
-            worker2.CancelAsync()
-            worker1.Dispose()
-            worker2.Dispose()
+            worker1?.CancelAsync()
+            worker2?.CancelAsync()
+            worker1?.Dispose()
+            worker2?.Dispose()
 
         Catch ex As Exception
         End Try
@@ -318,6 +318,7 @@ Public Class Form2
 
         strComputerCounter = 0
         For SearchLimit = 0 To strComputers.GetUpperBound(0)
+            If worker2.CancellationPending Then Exit For
             strPath = strComputers(SearchLimit)
 
             If My.Computer.Network.Ping(Trim(strPath)) Then
@@ -381,6 +382,7 @@ Public Class Form2
         Dim Pingable As Boolean
         Dim strSearchResult As String
         For Each computerResult In computerSearch.FindAll
+            If worker1.CancellationPending Then Exit For
             Pingable = True
             strSearchResult = GetProperty(computerResult, "name")
             ' Only names beginning with "HB" are pinged, queried and counted. Other names are
@@ -391,7 +393,7 @@ Public Class Form2
                     ' pingable, so a failed ping with no exception still goes on to connect.
                     My.Computer.Network.Ping(strSearchResult)
                 Catch ex As Exception
-                    Console.WriteLine(ex.InnerException.Message & " on checking " & strSearchResult)
+                    Console.WriteLine(If(ex.InnerException, ex).Message & " on checking " & strSearchResult)
                     Pingable = False
                 End Try
 
@@ -535,7 +537,7 @@ Public Class Form2
 
     End Sub
 
-    Private Sub lb_Queryresults_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lb_Queryresults_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lv_QueryResults.MouseDoubleClick
 
         If My.Settings.ManagePCPath = "" Then
 
@@ -549,20 +551,21 @@ Public Class Form2
                 If _OpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     My.Settings.ManagePCPath = _OpenFileDialog.FileName
                     My.Settings.Save()
-                    Try
-
-
-
-                    Catch ex As Exception
-                        MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End Try
-
+                Else
+                    Exit Sub
                 End If
 
 
             End Using
 
         End If
+
+        Try
+            ' Opens the double-clicked machine in ManagePC.
+            Process.Start(My.Settings.ManagePCPath, lv_QueryResults.GetItemAt(e.X, e.Y).Text)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
     End Sub
 

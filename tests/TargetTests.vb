@@ -1,0 +1,100 @@
+Imports System.IO
+
+''' <summary>Running a query on the local machine, a remote machine, a list of machines and the domain.</summary>
+Public Class TargetTests
+    Inherits FormTest
+
+    <Fact>
+    Public Sub RunsOnTheLocalMachine()
+        Run("SELECT * From Win32_OperatingSystem")
+        Assert.Equal({"Property", "Value"}, Form.lv_QueryResults.Columns.Cast(Of ColumnHeader)().Select(Function(c) c.Text))
+        Assert.Equal({"Caption=Microsoft Windows 10 Pro", "Version=10.0.19045", "MUILanguages=en-US, de-DE", "NumberOfProcesses=112"}, Rows())
+    End Sub
+
+    <Fact>
+    Public Sub RunsOnARemoteMachineTypedInTheBox()
+        Form.RadioButton2.Checked = True
+        Assert.True(Form.txt_Computer.Enabled)
+        Form.txt_Computer.Text = "HB01"
+        Run("SELECT Name, ProcessId From Win32_Service WHERE ProcessId > 0")
+        Assert.Equal({"Name=Spooler", "ProcessId=2284"}, Rows())
+
+        Form.txt_Computer.Text = "HB09"
+        Answer("Error", "OK")
+        Run("SELECT * From Win32_Service")
+        Assert.Equal({"Unable to connect to HB09"}, Said)
+
+        Form.RadioButton1.Checked = True
+        Assert.False(Form.txt_Computer.Enabled)
+    End Sub
+
+    <Theory>
+    <InlineData("Carriage Return", vbCrLf)>
+    <InlineData("Comma", ",")>
+    <InlineData("Tab", vbTab)>
+    Public Sub RunsOnAListOfMachinesFromAFile(ByVal delimiterName As String, ByVal delimiter As String)
+        Pick(Form.Delimiters, delimiterName)
+        RunOnList("HB01" & delimiter & "HB02" & delimiter, SpoolerRunning)
+        Assert.Equal({"Machines scanned: 1 of 3", "Machines scanned: 2 of 3", "Machines scanned: 3 of 3", ""}, Shown)
+        Assert.Equal({"The query has completed.  Do you wish to view the results?"}, Said)
+        Assert.Equal("Machines matching query", Form.lv_QueryResults.Columns(0).Text)
+        Assert.Equal({"HB01"}, Rows())
+    End Sub
+
+    <Fact>
+    Public Sub RunsOnAllMachinesOfTheDomainOnceConfirmed()
+        Form.RadioButton3.Checked = True
+        Answer("Long-running query warning!", "No")
+        Run(SpoolerRunning)
+        Assert.Equal("Ready", Form.lbl_QueryStatus.Text)
+        Assert.Empty(Shown)
+
+        Answer("Long-running query warning!", "Yes")
+        Answer("Query completed", "Yes")
+        Run(SpoolerRunning)
+        WaitFor(Function() Form.lbl_QueryStatus.Text = "Query complete!")
+        Assert.Equal({"Machines checked: 1 of 4", "Machines checked: 2 of 4", "Machines checked: 3 of 4", ""}, Shown)
+        Assert.Equal({"HB01"}, Rows())
+    End Sub
+
+    ' Starts a run over 5000 machines and waits for its first progress.
+    Private Sub StartLongRun(ByVal target As RadioButton)
+        Dim List As String = Path.GetTempFileName()
+        File.WriteAllText(List, String.Concat(Enumerable.Range(1, 5000).Select(Function(i) "HB01,")))
+        Pick(Form.Delimiters, "Comma")
+        Answer("Open", "Open", List)
+        Form.btn_Browse.PerformClick()
+        ' The domain: 5000 computers named HB01.
+        Dim Domain As String = Path.GetTempFileName()
+        File.WriteAllText(Domain, "dn:" & vbLf & "defaultNamingContext: DC=big" & vbLf & String.Concat(Enumerable.Range(1, 5000).Select(Function(i) vbLf & "dn: CN=C" & i & ",DC=big" & vbLf & "objectCategory: computer" & vbLf & "name: HB01" & vbLf)))
+        Environment.SetEnvironmentVariable("DIRECTORY_LDIF", Domain)
+        target.Checked = True
+        If target Is Form.RadioButton3 Then Answer("Long-running query warning!", "Yes")
+        Run(SpoolerRunning)
+        WaitFor(Function() Shown.Count > 0)
+    End Sub
+
+    ' The last count shown before the completion question, once that is answered no.
+    Private Function LastCount() As Integer
+        Answer("Query completed", "No")
+        WaitFor(Function() Said.Any(Function(s) s.StartsWith("The query has completed")))
+        Return CInt(Shown.Last(Function(s) s <> "").Split(" "c)(2))
+    End Function
+
+    <Theory>
+    <InlineData("RadioButton4")>
+    <InlineData("RadioButton3")>
+    Public Sub CancelStopsARun(ByVal target As String)
+        StartLongRun(CType(Form.GroupBox1.Controls(target), RadioButton))
+        Answer("Cancel", "Yes")
+        Form.btn_CancelQuery.PerformClick()
+        Assert.InRange(LastCount(), 1, 4999)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowStopsAListRun()
+        StartLongRun(Form.RadioButton4)
+        Form.Close()
+        Assert.InRange(LastCount(), 1, 4999)
+    End Sub
+End Class
