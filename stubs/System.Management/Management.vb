@@ -281,24 +281,17 @@ Public Class ManagementObjectSearcher
         Return True
     End Function
 
+    ' Conditions joined by OR, each of them conditions joined by AND.
     Private Shared Function ParseOr(ByVal tokens As Queue(Of String)) As Func(Of ManagementBaseObject, Boolean)
-        Dim Condition As Func(Of ManagementBaseObject, Boolean) = ParseAnd(tokens)
-        While Accept(tokens, "OR")
-            Dim Left As Func(Of ManagementBaseObject, Boolean) = Condition
-            Dim Right As Func(Of ManagementBaseObject, Boolean) = ParseAnd(tokens)
-            Condition = Function(o) Left(o) OrElse Right(o)
-        End While
-        Return Condition
-    End Function
-
-    Private Shared Function ParseAnd(ByVal tokens As Queue(Of String)) As Func(Of ManagementBaseObject, Boolean)
-        Dim Condition As Func(Of ManagementBaseObject, Boolean) = ParseNot(tokens)
-        While Accept(tokens, "AND")
-            Dim Left As Func(Of ManagementBaseObject, Boolean) = Condition
-            Dim Right As Func(Of ManagementBaseObject, Boolean) = ParseNot(tokens)
-            Condition = Function(o) Left(o) AndAlso Right(o)
-        End While
-        Return Condition
+        Dim Terms As New List(Of Func(Of ManagementBaseObject, Boolean))
+        Do
+            Dim Factors As New List(Of Func(Of ManagementBaseObject, Boolean))
+            Do
+                Factors.Add(ParseNot(tokens))
+            Loop While Accept(tokens, "AND")
+            Terms.Add(Function(o) Factors.All(Function(f) f(o)))
+        Loop While Accept(tokens, "OR")
+        Return Function(o) Terms.Any(Function(t) t(o))
     End Function
 
     ' NOT condition, (condition), or Property operator literal.
