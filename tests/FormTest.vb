@@ -11,7 +11,7 @@ Imports System.Reflection
 Public MustInherit Class FormTest
     Implements IDisposable
 
-    Protected Shared ReadOnly Stubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs"))
+    Friend Shared ReadOnly Stubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs"))
     Protected Const SpoolerRunning As String = "SELECT * From Win32_Service WHERE Name = 'Spooler' AND State = 'Running'"
     Protected ReadOnly Form As Form2
     ' What each answered box said, and what the machine count label showed, in order.
@@ -78,13 +78,17 @@ Public MustInherit Class FormTest
         Form.btn_RunQuery.PerformClick()
     End Sub
 
-    ' Picks the machine list in the Browse dialog and runs the query on it, answering yes to view
-    ' the results.
-    Protected Sub RunOnList(ByVal machines As String, ByVal query As String)
+    ' Writes the machine list to a file and picks it in the Browse dialog.
+    Protected Sub Browse(ByVal machines As String)
         Dim List As String = Path.GetTempFileName()
         File.WriteAllText(List, machines)
         Answer("Open", "Open", List)
         Form.btn_Browse.PerformClick()
+    End Sub
+
+    ' Runs the query on the machine list, answering yes to view the results.
+    Protected Sub RunOnList(ByVal machines As String, ByVal query As String)
+        Browse(machines)
         Answer("Query completed", "Yes")
         Run(query)
         WaitFor(Function() Form.lbl_QueryStatus.Text = "Query complete!")

@@ -16,7 +16,7 @@ Public Class StartTests
     Private Shared Sub StartAndClose(ByVal arguments As String)
         Dim Start As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WMIQueryBuilder.exe") & """ " & arguments) With {.UseShellExecute = False}
         Start.EnvironmentVariables("XDG_DATA_HOME") = Settings
-        Start.EnvironmentVariables("WMI_REPOSITORY") = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "wmi")
+        Start.EnvironmentVariables("WMI_REPOSITORY") = Path.Combine(FormTest.Stubs, "wmi")
         Dim Before As Integer = MainWindows()
         Using Program As Process = Process.Start(Start)
             Dim Clock As Stopwatch = Stopwatch.StartNew()

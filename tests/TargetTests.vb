@@ -59,11 +59,8 @@ Public Class TargetTests
 
     ' Starts a run over 5000 machines and waits for its first progress.
     Private Sub StartLongRun(ByVal target As RadioButton)
-        Dim List As String = Path.GetTempFileName()
-        File.WriteAllText(List, String.Concat(Enumerable.Range(1, 5000).Select(Function(i) "HB01,")))
         Pick(Form.Delimiters, "Comma")
-        Answer("Open", "Open", List)
-        Form.btn_Browse.PerformClick()
+        Browse(String.Concat(Enumerable.Range(1, 5000).Select(Function(i) "HB01,")))
         ' The domain: 5000 computers named HB01.
         Dim Domain As String = Path.GetTempFileName()
         File.WriteAllText(Domain, "dn:" & vbLf & "defaultNamingContext: DC=big" & vbLf & String.Concat(Enumerable.Range(1, 5000).Select(Function(i) vbLf & "dn: CN=C" & i & ",DC=big" & vbLf & "objectCategory: computer" & vbLf & "name: HB01" & vbLf)))
