@@ -54,6 +54,11 @@ Public Class ManagementScope
         If Repository Is Nothing Then Throw New Runtime.InteropServices.COMException("The RPC server is unavailable.")
         Classes = XDocument.Load(Repository).Root.<class>.Select(Function(c) New ManagementClass(c)).ToList()
     End Sub
+
+    ' The class of that name, without regard to case, or Nothing.
+    Friend Function FindClass(ByVal className As String) As ManagementClass
+        Return Classes.Find(Function(c) String.Equals(c.ClassName, className, StringComparison.OrdinalIgnoreCase))
+    End Function
 End Class
 
 Public Class ObjectQuery
@@ -101,7 +106,7 @@ Public Class ManagementClass
     Public Sub New(ByVal path As String)
         Dim Scope As New ManagementScope("\\.\root\cimv2")
         Scope.Connect()
-        Dim Found As ManagementClass = Scope.Classes.Find(Function(c) String.Equals(c.ClassName, path, StringComparison.OrdinalIgnoreCase))
+        Dim Found As ManagementClass = Scope.FindClass(path)
         If Found Is Nothing Then Throw New ManagementException("Not found")
         ClassName = Found.ClassName
         Properties.Items.AddRange(Found.Properties.Items)
@@ -254,7 +259,7 @@ Public Class ManagementObjectSearcher
             Return
         End If
 
-        Dim Found As ManagementClass = Scope.Classes.Find(Function(c) String.Equals(c.ClassName, ClassName, StringComparison.OrdinalIgnoreCase))
+        Dim Found As ManagementClass = Scope.FindClass(ClassName)
         If Found Is Nothing Then Throw New ManagementException("Invalid class")
         For Each Instance As ManagementObject In Found.Instances.Where(Where)
             If Selected(0) <> "*" Then
