@@ -46,8 +46,8 @@ Public Class Form2
         End Try
 
         blnFormLoading = True
-        ' Local scope used by EnumClasses during load. RunQuery and the workers replace it per
-        ' target.
+        ' Local scope used by EnumClasses during load. RunQuery replaces it per target; the workers
+        ' use their own.
         WMIScope = New ManagementScope("\\.\root\cimv2")
 
         ' Setting the index fires Delimiters_SelectedIndexChanged, which checks RadioButton4. The
@@ -264,29 +264,34 @@ Public Class Form2
             ' Results are fetched as they are enumerated instead of waiting for the full set.
             WMISearcher.Options.ReturnImmediately = True
 
-            For Each objManagementObject In WMISearcher.Get
-                objPropertyDataCollection = objManagementObject.Properties
+            ' A query the machine cannot read, such as a WHERE clause with no value, shows its error.
+            Try
+                For Each objManagementObject In WMISearcher.Get
+                    objPropertyDataCollection = objManagementObject.Properties
 
-                Dim PropEnum As System.Management.PropertyDataCollection.PropertyDataEnumerator
-                PropEnum = objPropertyDataCollection.GetEnumerator
-                Dim lvi As System.Windows.Forms.ListViewItem
+                    Dim PropEnum As System.Management.PropertyDataCollection.PropertyDataEnumerator
+                    PropEnum = objPropertyDataCollection.GetEnumerator
+                    Dim lvi As System.Windows.Forms.ListViewItem
 
-                While PropEnum.MoveNext
-                    objPropertyData = PropEnum.Current
+                    While PropEnum.MoveNext
+                        objPropertyData = PropEnum.Current
 
-                    Try
-                        ' Two sub-items per row: property name, then its value as text.
-                        Dim ltmpSubItems(1) As String
+                        Try
+                            ' Two sub-items per row: property name, then its value as text.
+                            Dim ltmpSubItems(1) As String
 
-                        ltmpSubItems(0) = objPropertyData.Name.ToString
-                        ltmpSubItems(1) = GetPropertyValue(objPropertyData)
+                            ltmpSubItems(0) = objPropertyData.Name.ToString
+                            ltmpSubItems(1) = GetPropertyValue(objPropertyData)
 
-                        lvi = New System.Windows.Forms.ListViewItem(ltmpSubItems)
-                        lv_QueryResults.Items.Add(lvi)
-                    Catch ex As Exception
-                    End Try
-                End While
-            Next objManagementObject
+                            lvi = New System.Windows.Forms.ListViewItem(ltmpSubItems)
+                            lv_QueryResults.Items.Add(lvi)
+                        Catch ex As Exception
+                        End Try
+                    End While
+                Next objManagementObject
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
             AutoSizeColumns(lv_QueryResults)
         Else
             MessageBox.Show("Unable to connect to " & strComputer, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -300,7 +305,8 @@ Public Class Form2
     ' Runs a query on a computer list - this sets objects dimensions first since it queries a lot of the same class.
     Public Sub RunQueryOnList(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
 
-        btn_Browse.Enabled = True
+        ' This runs on a worker thread, so the button is set on the form's thread.
+        btn_Browse.Invoke(New MethodInvoker(Sub() btn_Browse.Enabled = True))
         Dim strComputerCounter As Integer
         Dim SearchLimit As Integer
         Dim strPath As String
@@ -315,13 +321,23 @@ Public Class Form2
         ComputerCollection.Clear()
 
         Dim WMISearcher As ManagementObjectSearcher
+        ' The worker's own scope. The form's WMIScope is set by runs on the UI thread.
+        Dim WMIScope As ManagementScope
 
         strComputerCounter = 0
         For SearchLimit = 0 To strComputers.GetUpperBound(0)
             If worker2.CancellationPending Then Exit For
             strPath = strComputers(SearchLimit)
 
-            If My.Computer.Network.Ping(Trim(strPath)) Then
+            ' An empty entry or a name that cannot be resolved makes Ping raise. That machine is
+            ' skipped, and the run goes on.
+            Dim Pingable As Boolean = False
+            Try
+                Pingable = My.Computer.Network.Ping(Trim(strPath))
+            Catch ex As Exception
+            End Try
+
+            If Pingable Then
 
                 WMIScope = New ManagementScope("\\" & Trim(strPath) & "\root\cimv2", WMIConnectionOptions)
 
@@ -358,12 +374,13 @@ Public Class Form2
     ' Returns a list of machines from the current AD scope.
     Public Sub RunQueryOnAll(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
 
-        btn_Browse.Enabled = True
+        btn_Browse.Invoke(New MethodInvoker(Sub() btn_Browse.Enabled = True))
 
         Dim rootDSE As DirectoryEntry = New DirectoryEntry("LDAP://RootDSE")
         Dim dse As String = rootDSE.Properties("DefaultNamingContext").Value.ToString()
         Dim root As DirectoryEntry = New DirectoryEntry("LDAP://" + dse)
         Dim strComputerCounter As Integer = 0
+        Dim WMIScope As ManagementScope
         ComputerCollection.Clear()
         Dim computerSearch As DirectorySearcher = New DirectorySearcher(root)
         With computerSearch
@@ -489,6 +506,14 @@ Public Class Form2
 
     ' Displays a MSGBox saying whether the background operation was completed.
     Private Sub Worker_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+
+        ' A run that failed, for example with no list file chosen, shows its error instead.
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            lbl_QueryStatus.Text = "Ready"
+            lbl_MachineCount.Text = ""
+            Exit Sub
+        End If
 
         ' Declining leaves the earlier results in the list view. ComputerCollection keeps the
         ' matches until the next list or domain run clears it.

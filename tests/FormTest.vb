@@ -36,13 +36,18 @@ Public MustInherit Class FormTest
         Answers.Enqueue({caption, button, fileName})
     End Sub
 
+    ' A box that no answer waits for is closed, its caption kept in Said, so that the test fails instead of hanging.
     Private Sub AnswerOpenBox(ByVal sender As Object, ByVal e As EventArgs)
-        If Answers.Count = 0 Then Exit Sub
-        Dim Reply As String() = Answers.Peek()
-        For Each Box As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        For Each Box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList()
+            If Answers.Count = 0 OrElse Answers.Peek()(0) <> Box.Text Then
+                Said.Add("Unexpected: " & Box.Text)
+                Box.Close()
+                Continue For
+            End If
+            Dim Reply As String() = Answers.Peek()
             Dim Controls As IEnumerable(Of Control) = Box.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control)()))
             Dim Button As Button = Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = Reply(1))
-            If Box.Text <> Reply(0) OrElse Not Box.Visible OrElse Button Is Nothing Then Continue For
+            If Button Is Nothing Then Continue For
             Answers.Dequeue()
             Dim Text As FieldInfo = Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If Text IsNot Nothing Then Said.Add(CStr(Text.GetValue(Box)))

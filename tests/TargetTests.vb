@@ -28,6 +28,14 @@ Public Class TargetTests
         Assert.False(Form.txt_Computer.Enabled)
     End Sub
 
+    <Fact>
+    Public Sub AQueryWithNoValueShowsItsError()
+        Answer("Error", "OK")
+        Run("SELECT * From Win32_Service WHERE Name = ")
+        Assert.Equal({"Invalid query"}, Said)
+        Assert.Equal(Cursors.Default, Form.Cursor)
+    End Sub
+
     <Theory>
     <InlineData("Carriage Return", vbCrLf)>
     <InlineData("Comma", ",")>
@@ -39,6 +47,23 @@ Public Class TargetTests
         Assert.Equal({"The query has completed.  Do you wish to view the results?"}, Said)
         Assert.Equal("Machines matching query", Form.lv_QueryResults.Columns(0).Text)
         Assert.Equal({"HB01"}, Rows())
+    End Sub
+
+    <Fact>
+    Public Sub AListRunGoesOnPastAMachineThatCannotBeFound()
+        Pick(Form.Delimiters, "Comma")
+        RunOnList("HB03,HB01", SpoolerRunning)
+        Assert.Equal({"HB01"}, Rows())
+    End Sub
+
+    <Fact>
+    Public Sub AListRunThatFailsShowsItsErrorInsteadOfResults()
+        Form.RadioButton4.Checked = True
+        Answer("Error", "OK")
+        Run(SpoolerRunning)
+        WaitFor(Function() Form.lbl_QueryStatus.Text = "Ready")
+        Assert.Equal({"Value cannot be null." & vbLf & "Parameter name: path"}, Said)
+        Assert.Empty(Rows())
     End Sub
 
     <Fact>
@@ -86,6 +111,26 @@ Public Class TargetTests
         Answer("Cancel", "Yes")
         Form.btn_CancelQuery.PerformClick()
         Assert.InRange(LastCount(), 1, 4999)
+    End Sub
+
+    ' Cancel turns Browse off; the next run turns it on again, from the form's own thread.
+    <Theory>
+    <InlineData("RadioButton4")>
+    <InlineData("RadioButton3")>
+    Public Sub ARunTurnsBrowseBackOnFromTheFormsThread(ByVal target As String)
+        Browse("HB01")
+        Answer("Cancel", "Yes")
+        Form.btn_CancelQuery.PerformClick()
+        Assert.False(Form.btn_Browse.Enabled)
+        Dim FromWorker As Boolean = False
+        AddHandler Form.btn_Browse.EnabledChanged, Sub() FromWorker = FromWorker OrElse Form.btn_Browse.InvokeRequired
+        CType(Form.GroupBox1.Controls(target), RadioButton).Checked = True
+        If target = "RadioButton3" Then Answer("Long-running query warning!", "Yes")
+        Answer("Query completed", "Yes")
+        Run(SpoolerRunning)
+        WaitFor(Function() Form.lbl_QueryStatus.Text = "Query complete!")
+        Assert.True(Form.btn_Browse.Enabled)
+        Assert.False(FromWorker)
     End Sub
 
     <Fact>
