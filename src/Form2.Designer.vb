@@ -26,10 +26,10 @@ Partial Class Form2
         Me.btn_CancelQuery = New System.Windows.Forms.Button()
         Me.Delimiters = New System.Windows.Forms.ComboBox()
         Me.btn_Browse = New System.Windows.Forms.Button()
-        Me.RadioButton4 = New System.Windows.Forms.RadioButton()
-        Me.RadioButton3 = New System.Windows.Forms.RadioButton()
-        Me.RadioButton2 = New System.Windows.Forms.RadioButton()
-        Me.RadioButton1 = New System.Windows.Forms.RadioButton()
+        Me.rb_MachineList = New System.Windows.Forms.RadioButton()
+        Me.rb_DomainMachines = New System.Windows.Forms.RadioButton()
+        Me.rb_RemoteMachine = New System.Windows.Forms.RadioButton()
+        Me.rb_LocalMachine = New System.Windows.Forms.RadioButton()
         Me.combo_Classes = New System.Windows.Forms.ComboBox()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.QueryHistory = New System.Windows.Forms.ComboBox()
@@ -90,11 +90,11 @@ Partial Class Form2
         Me.GroupBox1.Controls.Add(Me.Delimiters)
         Me.GroupBox1.Controls.Add(Me.btn_RunQuery)
         Me.GroupBox1.Controls.Add(Me.btn_Browse)
-        Me.GroupBox1.Controls.Add(Me.RadioButton4)
-        Me.GroupBox1.Controls.Add(Me.RadioButton3)
-        Me.GroupBox1.Controls.Add(Me.RadioButton2)
+        Me.GroupBox1.Controls.Add(Me.rb_MachineList)
+        Me.GroupBox1.Controls.Add(Me.rb_DomainMachines)
+        Me.GroupBox1.Controls.Add(Me.rb_RemoteMachine)
         Me.GroupBox1.Controls.Add(Me.txt_Computer)
-        Me.GroupBox1.Controls.Add(Me.RadioButton1)
+        Me.GroupBox1.Controls.Add(Me.rb_LocalMachine)
         Me.GroupBox1.Location = New System.Drawing.Point(12, 390)
         Me.GroupBox1.Name = "GroupBox1"
         Me.GroupBox1.Size = New System.Drawing.Size(493, 182)
@@ -130,47 +130,47 @@ Partial Class Form2
         Me.btn_Browse.Text = "Browse"
         Me.btn_Browse.UseVisualStyleBackColor = True
         '
-        'RadioButton4
+        'rb_MachineList
         '
-        Me.RadioButton4.AutoSize = True
-        Me.RadioButton4.Location = New System.Drawing.Point(6, 81)
-        Me.RadioButton4.Name = "RadioButton4"
-        Me.RadioButton4.Size = New System.Drawing.Size(192, 17)
-        Me.RadioButton4.TabIndex = 3
-        Me.RadioButton4.Text = "All machines from a list delimited by "
-        Me.RadioButton4.UseVisualStyleBackColor = True
+        Me.rb_MachineList.AutoSize = True
+        Me.rb_MachineList.Location = New System.Drawing.Point(6, 81)
+        Me.rb_MachineList.Name = "rb_MachineList"
+        Me.rb_MachineList.Size = New System.Drawing.Size(192, 17)
+        Me.rb_MachineList.TabIndex = 3
+        Me.rb_MachineList.Text = "All machines from a list delimited by "
+        Me.rb_MachineList.UseVisualStyleBackColor = True
         '
-        'RadioButton3
+        'rb_DomainMachines
         '
-        Me.RadioButton3.AutoSize = True
-        Me.RadioButton3.Location = New System.Drawing.Point(6, 112)
-        Me.RadioButton3.Name = "RadioButton3"
-        Me.RadioButton3.Size = New System.Drawing.Size(168, 17)
-        Me.RadioButton3.TabIndex = 5
-        Me.RadioButton3.Text = "All machines in current domain"
-        Me.RadioButton3.UseVisualStyleBackColor = True
+        Me.rb_DomainMachines.AutoSize = True
+        Me.rb_DomainMachines.Location = New System.Drawing.Point(6, 112)
+        Me.rb_DomainMachines.Name = "rb_DomainMachines"
+        Me.rb_DomainMachines.Size = New System.Drawing.Size(168, 17)
+        Me.rb_DomainMachines.TabIndex = 5
+        Me.rb_DomainMachines.Text = "All machines in current domain"
+        Me.rb_DomainMachines.UseVisualStyleBackColor = True
         '
-        'RadioButton2
+        'rb_RemoteMachine
         '
-        Me.RadioButton2.AutoSize = True
-        Me.RadioButton2.Location = New System.Drawing.Point(6, 50)
-        Me.RadioButton2.Name = "RadioButton2"
-        Me.RadioButton2.Size = New System.Drawing.Size(105, 17)
-        Me.RadioButton2.TabIndex = 1
-        Me.RadioButton2.Text = "Remote machine"
-        Me.RadioButton2.UseVisualStyleBackColor = True
+        Me.rb_RemoteMachine.AutoSize = True
+        Me.rb_RemoteMachine.Location = New System.Drawing.Point(6, 50)
+        Me.rb_RemoteMachine.Name = "rb_RemoteMachine"
+        Me.rb_RemoteMachine.Size = New System.Drawing.Size(105, 17)
+        Me.rb_RemoteMachine.TabIndex = 1
+        Me.rb_RemoteMachine.Text = "Remote machine"
+        Me.rb_RemoteMachine.UseVisualStyleBackColor = True
         '
-        'RadioButton1
+        'rb_LocalMachine
         '
-        Me.RadioButton1.AutoSize = True
-        Me.RadioButton1.Checked = True
-        Me.RadioButton1.Location = New System.Drawing.Point(6, 19)
-        Me.RadioButton1.Name = "RadioButton1"
-        Me.RadioButton1.Size = New System.Drawing.Size(94, 17)
-        Me.RadioButton1.TabIndex = 0
-        Me.RadioButton1.TabStop = True
-        Me.RadioButton1.Text = "Local machine"
-        Me.RadioButton1.UseVisualStyleBackColor = True
+        Me.rb_LocalMachine.AutoSize = True
+        Me.rb_LocalMachine.Checked = True
+        Me.rb_LocalMachine.Location = New System.Drawing.Point(6, 19)
+        Me.rb_LocalMachine.Name = "rb_LocalMachine"
+        Me.rb_LocalMachine.Size = New System.Drawing.Size(94, 17)
+        Me.rb_LocalMachine.TabIndex = 0
+        Me.rb_LocalMachine.TabStop = True
+        Me.rb_LocalMachine.Text = "Local machine"
+        Me.rb_LocalMachine.UseVisualStyleBackColor = True
         '
         'combo_Classes
         '
@@ -438,11 +438,11 @@ Partial Class Form2
     Friend WithEvents btn_RunQuery As System.Windows.Forms.Button
     Friend WithEvents txt_Computer As System.Windows.Forms.TextBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_DomainMachines As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_RemoteMachine As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_LocalMachine As System.Windows.Forms.RadioButton
     Friend WithEvents combo_Classes As System.Windows.Forms.ComboBox
-    Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_MachineList As System.Windows.Forms.RadioButton
     Friend WithEvents btn_Browse As System.Windows.Forms.Button
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents QueryHistory As System.Windows.Forms.ComboBox

@@ -50,10 +50,10 @@ Public Class Form2
         ' use their own.
         WMIScope = New ManagementScope("\\.\root\cimv2")
 
-        ' Setting the index fires Delimiters_SelectedIndexChanged, which checks RadioButton4. The
+        ' Setting the index fires Delimiters_SelectedIndexChanged, which checks rb_MachineList. The
         ' next line must run after it so the form opens with the local machine selected.
         Delimiters.SelectedIndex = 0
-        RadioButton1.Checked = True
+        rb_LocalMachine.Checked = True
         EnumClasses()
         blnFormLoading = False
 
@@ -190,12 +190,12 @@ Public Class Form2
         ' Clears the progress text left from a previous background run.
         lbl_MachineCount.Text = ""
         Dim blnCancelRequested As Boolean = False
-        If RadioButton1.Checked Then
+        If rb_LocalMachine.Checked Then
             RunQuery(My.Computer.Name)
-        ElseIf RadioButton2.Checked Then
+        ElseIf rb_RemoteMachine.Checked Then
             RunQuery(txt_Computer.Text)
 
-        ElseIf RadioButton4.Checked Then
+        ElseIf rb_MachineList.Checked Then
 
             ' The editor text is captured into Query on the UI thread before the worker starts.
             ' Edits made during the run do not change the query being sent.
@@ -210,7 +210,7 @@ Public Class Form2
             worker2.RunWorkerAsync()
             lbl_QueryStatus.Text = "Query running...  "
 
-        ElseIf RadioButton3.Checked Then
+        ElseIf rb_DomainMachines.Checked Then
 
             If MessageBox.Show("Are you sure you want to run this query against ALL machines in the current domain?", "Long-running query warning!", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.No Then Exit Sub
 
@@ -543,9 +543,9 @@ Public Class Form2
 #Region "Control Specific"
 
     ' Enables the computer name box when the remote machine option is chosen, disables it otherwise.
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
+    Private Sub rb_RemoteMachine_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rb_RemoteMachine.CheckedChanged
 
-        ' This toggles instead of reading RadioButton2.Checked. It holds only because the text box
+        ' This toggles instead of reading rb_RemoteMachine.Checked. It holds only because the text box
         ' starts disabled and the event fires once on check and once on uncheck.
         If txt_Computer.Enabled Then
             txt_Computer.Enabled = False
@@ -558,7 +558,7 @@ Public Class Form2
     ' On selectindexchanged from the delimiters dropdown, selects the respective radiobutton 
     Private Sub Delimiters_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Delimiters.SelectedIndexChanged
 
-        RadioButton4.Checked = True
+        rb_MachineList.Checked = True
 
     End Sub
 
@@ -707,7 +707,7 @@ Public Class Form2
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' RunQueryOnList reads this path, so a file must be chosen before a list run.
             InputFile = OpenFileDialog1.FileName.ToString
-            RadioButton4.Checked = True
+            rb_MachineList.Checked = True
 
         End If
 

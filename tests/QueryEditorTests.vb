@@ -4,7 +4,7 @@ Public Class QueryEditorTests
 
     <Fact>
     Public Sub OpensOnTheLocalMachineWithTheClassListFilled()
-        Assert.True(Form.RadioButton1.Checked)
+        Assert.True(Form.rb_LocalMachine.Checked)
         Assert.Equal("Carriage Return", Form.Delimiters.Text)
         Assert.Equal("Win32_OperatingSystem", Form.combo_Classes.Text)
     End Sub

@@ -13,7 +13,7 @@ Public Class TargetTests
 
     <Fact>
     Public Sub RunsOnARemoteMachineTypedInTheBox()
-        Form.RadioButton2.Checked = True
+        Form.rb_RemoteMachine.Checked = True
         Assert.True(Form.txt_Computer.Enabled)
         Form.txt_Computer.Text = "HB01"
         Run("SELECT Name, ProcessId From Win32_Service WHERE ProcessId > 0")
@@ -24,7 +24,7 @@ Public Class TargetTests
         Run("SELECT * From Win32_Service")
         Assert.Equal({"Unable to connect to HB09"}, Said)
 
-        Form.RadioButton1.Checked = True
+        Form.rb_LocalMachine.Checked = True
         Assert.False(Form.txt_Computer.Enabled)
     End Sub
 
@@ -58,7 +58,7 @@ Public Class TargetTests
 
     <Fact>
     Public Sub AListRunThatFailsShowsItsErrorInsteadOfResults()
-        Form.RadioButton4.Checked = True
+        Form.rb_MachineList.Checked = True
         Answer("Error", "OK")
         Run(SpoolerRunning)
         WaitFor(Function() Form.lbl_QueryStatus.Text = "Ready")
@@ -68,7 +68,7 @@ Public Class TargetTests
 
     <Fact>
     Public Sub RunsOnAllMachinesOfTheDomainOnceConfirmed()
-        Form.RadioButton3.Checked = True
+        Form.rb_DomainMachines.Checked = True
         Answer("Long-running query warning!", "No")
         Run(SpoolerRunning)
         Assert.Equal("Ready", Form.lbl_QueryStatus.Text)
@@ -91,7 +91,7 @@ Public Class TargetTests
         File.WriteAllText(Domain, "dn:" & vbLf & "defaultNamingContext: DC=big" & vbLf & String.Concat(Enumerable.Range(1, 5000).Select(Function(i) vbLf & "dn: CN=C" & i & ",DC=big" & vbLf & "objectCategory: computer" & vbLf & "name: HB01" & vbLf)))
         Environment.SetEnvironmentVariable("DIRECTORY_LDIF", Domain)
         target.Checked = True
-        If target Is Form.RadioButton3 Then Answer("Long-running query warning!", "Yes")
+        If target Is Form.rb_DomainMachines Then Answer("Long-running query warning!", "Yes")
         Run(SpoolerRunning)
         WaitFor(Function() Shown.Count > 0)
     End Sub
@@ -104,8 +104,8 @@ Public Class TargetTests
     End Function
 
     <Theory>
-    <InlineData("RadioButton4")>
-    <InlineData("RadioButton3")>
+    <InlineData("rb_MachineList")>
+    <InlineData("rb_DomainMachines")>
     Public Sub CancelStopsARun(ByVal target As String)
         StartLongRun(CType(Form.GroupBox1.Controls(target), RadioButton))
         Answer("Cancel", "Yes")
@@ -115,8 +115,8 @@ Public Class TargetTests
 
     ' Cancel turns Browse off; the next run turns it on again, from the form's own thread.
     <Theory>
-    <InlineData("RadioButton4")>
-    <InlineData("RadioButton3")>
+    <InlineData("rb_MachineList")>
+    <InlineData("rb_DomainMachines")>
     Public Sub ARunTurnsBrowseBackOnFromTheFormsThread(ByVal target As String)
         Browse("HB01")
         Answer("Cancel", "Yes")
@@ -125,7 +125,7 @@ Public Class TargetTests
         Dim FromWorker As Boolean = False
         AddHandler Form.btn_Browse.EnabledChanged, Sub() FromWorker = FromWorker OrElse Form.btn_Browse.InvokeRequired
         CType(Form.GroupBox1.Controls(target), RadioButton).Checked = True
-        If target = "RadioButton3" Then Answer("Long-running query warning!", "Yes")
+        If target = "rb_DomainMachines" Then Answer("Long-running query warning!", "Yes")
         Answer("Query completed", "Yes")
         Run(SpoolerRunning)
         WaitFor(Function() Form.lbl_QueryStatus.Text = "Query complete!")
@@ -135,7 +135,7 @@ Public Class TargetTests
 
     <Fact>
     Public Sub ClosingTheWindowStopsAListRun()
-        StartLongRun(Form.RadioButton4)
+        StartLongRun(Form.rb_MachineList)
         Form.Close()
         Assert.InRange(LastCount(), 1, 4999)
     End Sub
