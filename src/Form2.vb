@@ -24,8 +24,8 @@ Public Class Form2
     Dim ComputerCollection As Collection = New Microsoft.VisualBasic.Collection
     Dim InputFile As String
     Dim Delimiter As String
-    Dim worker1 As BackgroundWorker
-    Dim worker2 As BackgroundWorker
+    Dim domainWorker As BackgroundWorker
+    Dim listWorker As BackgroundWorker
     Dim blnFormLoading As Boolean
 
     Dim sBuilder As System.Text.StringBuilder
@@ -62,10 +62,10 @@ Public Class Form2
     Private Sub Form2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         Try
-            worker1?.CancelAsync()
-            worker2?.CancelAsync()
-            worker1?.Dispose()
-            worker2?.Dispose()
+            domainWorker?.CancelAsync()
+            listWorker?.CancelAsync()
+            domainWorker?.Dispose()
+            listWorker?.Dispose()
 
         Catch ex As Exception
         End Try
@@ -201,13 +201,13 @@ Public Class Form2
             ' Edits made during the run do not change the query being sent.
             Query = New SelectQuery(rtb_QueryText.Text)
 
-            worker2 = New BackgroundWorker
-            AddHandler worker2.DoWork, AddressOf RunQueryOnList
-            AddHandler worker2.RunWorkerCompleted, AddressOf Worker_RunWorkerCompleted
-            AddHandler worker2.ProgressChanged, AddressOf Worker_ProgressChanged
-            worker2.WorkerSupportsCancellation = True
-            worker2.WorkerReportsProgress = True
-            worker2.RunWorkerAsync()
+            listWorker = New BackgroundWorker
+            AddHandler listWorker.DoWork, AddressOf RunQueryOnList
+            AddHandler listWorker.RunWorkerCompleted, AddressOf Worker_RunWorkerCompleted
+            AddHandler listWorker.ProgressChanged, AddressOf Worker_ProgressChanged
+            listWorker.WorkerSupportsCancellation = True
+            listWorker.WorkerReportsProgress = True
+            listWorker.RunWorkerAsync()
             lbl_QueryStatus.Text = "Query running...  "
 
         ElseIf rb_DomainMachines.Checked Then
@@ -215,13 +215,13 @@ Public Class Form2
             If MessageBox.Show("Are you sure you want to run this query against ALL machines in the current domain?", "Long-running query warning!", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.No Then Exit Sub
 
             Query = New SelectQuery(rtb_QueryText.Text)
-            worker1 = New BackgroundWorker
-            AddHandler worker1.DoWork, AddressOf RunQueryOnAll
-            AddHandler worker1.RunWorkerCompleted, AddressOf Worker_RunWorkerCompleted
-            AddHandler worker1.ProgressChanged, AddressOf Worker_ProgressChanged
-            worker1.WorkerSupportsCancellation = True
-            worker1.WorkerReportsProgress = True
-            worker1.RunWorkerAsync()
+            domainWorker = New BackgroundWorker
+            AddHandler domainWorker.DoWork, AddressOf RunQueryOnAll
+            AddHandler domainWorker.RunWorkerCompleted, AddressOf Worker_RunWorkerCompleted
+            AddHandler domainWorker.ProgressChanged, AddressOf Worker_ProgressChanged
+            domainWorker.WorkerSupportsCancellation = True
+            domainWorker.WorkerReportsProgress = True
+            domainWorker.RunWorkerAsync()
             lbl_QueryStatus.Text = "Query running....  "
         End If
 
@@ -326,7 +326,7 @@ Public Class Form2
 
         strComputerCounter = 0
         For SearchLimit = 0 To strComputers.GetUpperBound(0)
-            If worker2.CancellationPending Then Exit For
+            If listWorker.CancellationPending Then Exit For
             strPath = strComputers(SearchLimit)
 
             ' An empty entry or a name that cannot be resolved makes Ping raise. That machine is
@@ -365,7 +365,7 @@ Public Class Form2
 
             ' The percentage is always 0. Only the UserState text is shown. With three entries the
             ' messages run "1 of 3" through "3 of 3".
-            worker2.ReportProgress(0, "Machines scanned: " & strComputerCounter & " of " & strComputers.Length)
+            listWorker.ReportProgress(0, "Machines scanned: " & strComputerCounter & " of " & strComputers.Length)
 
         Next SearchLimit
 
@@ -399,7 +399,7 @@ Public Class Form2
         Dim Pingable As Boolean
         Dim strSearchResult As String
         For Each computerResult In computerSearch.FindAll
-            If worker1.CancellationPending Then Exit For
+            If domainWorker.CancellationPending Then Exit For
             Pingable = True
             strSearchResult = GetProperty(computerResult, "name")
             ' Only names beginning with "HB" are pinged, queried and counted. Other names are
@@ -439,7 +439,7 @@ Public Class Form2
                 strComputerCounter = strComputerCounter + 1
 
 
-                worker1.ReportProgress(0, "Machines checked: " & strComputerCounter & " of " & Rcount)
+                domainWorker.ReportProgress(0, "Machines checked: " & strComputerCounter & " of " & Rcount)
             End If
 
         Next
@@ -686,13 +686,13 @@ Public Class Form2
             Try
                 ' A worker is Nothing until its mode has run once. Each worker has its own Try so
                 ' that a missing one does not stop the other from being handled.
-                worker1.CancelAsync()
-                worker1.Dispose()
+                domainWorker.CancelAsync()
+                domainWorker.Dispose()
             Catch ex As Exception
             End Try
             Try
-                worker2.CancelAsync()
-                worker2.Dispose()
+                listWorker.CancelAsync()
+                listWorker.Dispose()
             Catch ex As Exception
             End Try
         End If
