@@ -307,9 +307,9 @@ Public Class Form2
 
         ' This runs on a worker thread, so the button is set on the form's thread.
         btn_Browse.Invoke(New MethodInvoker(Sub() btn_Browse.Enabled = True))
-        Dim strComputerCounter As Integer
-        Dim SearchLimit As Integer
-        Dim strPath As String
+        Dim ComputerCounter As Integer
+        Dim ComputerIndex As Integer
+        Dim strComputer As String
         Dim strContents As String
 
         strContents = My.Computer.FileSystem.ReadAllText(InputFile)
@@ -324,22 +324,22 @@ Public Class Form2
         ' The worker's own scope. The form's WMIScope is set by runs on the UI thread.
         Dim WMIScope As ManagementScope
 
-        strComputerCounter = 0
-        For SearchLimit = 0 To strComputers.GetUpperBound(0)
+        ComputerCounter = 0
+        For ComputerIndex = 0 To strComputers.GetUpperBound(0)
             If listWorker.CancellationPending Then Exit For
-            strPath = strComputers(SearchLimit)
+            strComputer = strComputers(ComputerIndex)
 
             ' An empty entry or a name that cannot be resolved makes Ping raise. That machine is
             ' skipped, and the run goes on.
             Dim Pingable As Boolean = False
             Try
-                Pingable = My.Computer.Network.Ping(Trim(strPath))
+                Pingable = My.Computer.Network.Ping(Trim(strComputer))
             Catch ex As Exception
             End Try
 
             If Pingable Then
 
-                WMIScope = New ManagementScope("\\" & Trim(strPath) & "\root\cimv2", WMIConnectionOptions)
+                WMIScope = New ManagementScope("\\" & Trim(strComputer) & "\root\cimv2", WMIConnectionOptions)
 
                 Try
                     WMIScope.Connect()
@@ -348,7 +348,7 @@ Public Class Form2
                 End Try
 
                 If WMIScope.IsConnected Then
-                    Debug.Print(strPath)
+                    Debug.Print(strComputer)
                     WMISearcher = New ManagementObjectSearcher(WMIScope, Query)
                     WMISearcher.Options.ReturnImmediately = True
                     ' Get.Count enumerates the results, so a machine is recorded when at least one
@@ -356,18 +356,18 @@ Public Class Form2
                     If WMISearcher.Get.Count > 0 Then
                         ' The untrimmed entry is recorded, while the ping and scope use the
                         ' trimmed name.
-                        ComputerCollection.Add(strComputers(SearchLimit))
+                        ComputerCollection.Add(strComputers(ComputerIndex))
                     End If
                 End If
             End If
-            strComputerCounter = strComputerCounter + 1
+            ComputerCounter = ComputerCounter + 1
 
 
             ' The percentage is always 0. Only the UserState text is shown. With three entries the
             ' messages run "1 of 3" through "3 of 3".
-            listWorker.ReportProgress(0, "Machines scanned: " & strComputerCounter & " of " & strComputers.Length)
+            listWorker.ReportProgress(0, "Machines scanned: " & ComputerCounter & " of " & strComputers.Length)
 
-        Next SearchLimit
+        Next ComputerIndex
 
     End Sub
 
@@ -379,7 +379,7 @@ Public Class Form2
         Dim rootDSE As DirectoryEntry = New DirectoryEntry("LDAP://RootDSE")
         Dim dse As String = rootDSE.Properties("DefaultNamingContext").Value.ToString()
         Dim root As DirectoryEntry = New DirectoryEntry("LDAP://" + dse)
-        Dim strComputerCounter As Integer = 0
+        Dim ComputerCounter As Integer = 0
         Dim WMIScope As ManagementScope
         ComputerCollection.Clear()
         Dim computerSearch As DirectorySearcher = New DirectorySearcher(root)
@@ -436,10 +436,10 @@ Public Class Form2
                         End Try
                     End If
                 End If
-                strComputerCounter = strComputerCounter + 1
+                ComputerCounter = ComputerCounter + 1
 
 
-                domainWorker.ReportProgress(0, "Machines checked: " & strComputerCounter & " of " & Rcount)
+                domainWorker.ReportProgress(0, "Machines checked: " & ComputerCounter & " of " & Rcount)
             End If
 
         Next
@@ -449,7 +449,7 @@ Public Class Form2
 #End Region
 
 #Region "Results Handler"
-    ' Gets the property name of the current item.
+    ' Gets a property of a directory search result.
     Public Function GetProperty(ByVal srSearchResult As SearchResult, ByVal strPropertyName As String) As String
         ' Returns the first value of the property, or an empty string when the result does not
         ' carry it.
@@ -562,7 +562,7 @@ Public Class Form2
 
     End Sub
 
-    Private Sub lb_Queryresults_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lv_QueryResults.MouseDoubleClick
+    Private Sub lv_QueryResults_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lv_QueryResults.MouseDoubleClick
 
         If My.Settings.ManagePCPath = "" Then
 
