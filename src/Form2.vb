@@ -39,7 +39,7 @@ Public Class Form2
         Try
             ' The first command-line argument, when given, is saved as the ManagePC path. With no
             ' arguments the index raises, and the stored setting is kept.
-            My.Settings.ManagePCPath = My.Application.CommandLineArgs(0).ToString()
+            My.Settings.ManagePCPath = My.Application.CommandLineArgs(0)
             My.Settings.Save()
         Catch ex As Exception
 
@@ -139,7 +139,7 @@ Public Class Form2
         PropEnum = PropertyCollection.GetEnumerator
         While PropEnum.MoveNext
             objProperty = PropEnum.Current
-            btndd_WMIProperties.DropDownItems.Add(objProperty.Name.ToString)
+            btndd_WMIProperties.DropDownItems.Add(objProperty.Name)
 
         End While
 
@@ -280,7 +280,7 @@ Public Class Form2
                             ' Two sub-items per row: property name, then its value as text.
                             Dim ltmpSubItems(1) As String
 
-                            ltmpSubItems(0) = objPropertyData.Name.ToString
+                            ltmpSubItems(0) = objPropertyData.Name
                             ltmpSubItems(1) = GetPropertyValue(objPropertyData)
 
                             lvi = New System.Windows.Forms.ListViewItem(ltmpSubItems)
@@ -530,7 +530,7 @@ Public Class Form2
         Dim lvi As System.Windows.Forms.ListViewItem
         lv_QueryResults.Columns.Add("Machines matching query")
         For Each strObjectName In ComputerCollection
-            lvi = New System.Windows.Forms.ListViewItem(strObjectName.ToString)
+            lvi = New System.Windows.Forms.ListViewItem(strObjectName)
             lv_QueryResults.Items.Add(lvi)
         Next strObjectName
         lbl_QueryStatus.Text = "Query complete!"
@@ -706,7 +706,7 @@ Public Class Form2
 
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' RunQueryOnList reads this path, so a file must be chosen before a list run.
-            InputFile = OpenFileDialog1.FileName.ToString
+            InputFile = OpenFileDialog1.FileName
             rb_MachineList.Checked = True
 
         End If
