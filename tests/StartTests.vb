@@ -5,11 +5,17 @@ Public Class StartTests
 
     Private Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "WMIQueryBuilder.Tests." & Guid.NewGuid().ToString())
 
-    ' How many of the program's main windows the X server shows.
-    Private Shared Function MainWindows() As Integer
-        Using Windows As Process = Process.Start(New ProcessStartInfo("xwininfo", "-root -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Return Windows.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).Count(Function(line) line.Contains("""WMI Query Builder 1.04"""))
+    ' What xwininfo prints with these arguments.
+    Private Shared Function WindowInfo(ByVal arguments As String) As String
+        Using Info As Process = Process.Start(New ProcessStartInfo("xwininfo", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return Info.StandardOutput.ReadToEnd()
         End Using
+    End Function
+
+    ' How many of the program's main windows the X server shows. A window is created before the
+    ' form's Load runs, and mapped after it.
+    Private Shared Function MainWindows() As Integer
+        Return WindowInfo("-root -tree").Split({vbLf}, StringSplitOptions.None).Where(Function(line) line.Contains("""WMI Query Builder 1.04""")).Count(Function(line) WindowInfo("-id " & line.Trim().Split(" "c)(0)).Contains("IsViewable"))
     End Function
 
     ' Starts the program with these arguments and ends it once its main window has opened.
