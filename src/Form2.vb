@@ -17,18 +17,12 @@ Public Class Form2
 #Region "Variables"
     Dim WMIScope As System.Management.ManagementScope
     Dim WMIConnectionOptions As System.Management.ConnectionOptions = New System.Management.ConnectionOptions
-    Dim objManagementScope As System.Management.ManagementScope
-    Dim objManagementClass As System.Management.ManagementClass
-    Dim objManagementBaseObject As System.Management.ManagementBaseObject
     Dim Query As SelectQuery
     Dim ComputerCollection As Collection = New Microsoft.VisualBasic.Collection
     Dim InputFile As String
     Dim Delimiter As String
     Dim domainWorker As BackgroundWorker
     Dim listWorker As BackgroundWorker
-    Dim blnFormLoading As Boolean
-
-    Dim sBuilder As System.Text.StringBuilder
 
 #End Region
 
@@ -45,7 +39,6 @@ Public Class Form2
 
         End Try
 
-        blnFormLoading = True
         ' Local scope used by EnumClasses during load. RunQuery replaces it per target; the workers
         ' use their own.
         WMIScope = New ManagementScope("\\.\root\cimv2")
@@ -55,7 +48,6 @@ Public Class Form2
         Delimiters.SelectedIndex = 0
         rb_LocalMachine.Checked = True
         EnumClasses()
-        blnFormLoading = False
 
     End Sub
 
@@ -189,7 +181,6 @@ Public Class Form2
     Public Sub CheckQueryTarget()
         ' Clears the progress text left from a previous background run.
         lbl_MachineCount.Text = ""
-        Dim blnCancelRequested As Boolean = False
         If rb_LocalMachine.Checked Then
             RunQuery(My.Computer.Name)
         ElseIf rb_RemoteMachine.Checked Then
